@@ -99,30 +99,30 @@ Friend Structure cSettings
         On Error Resume Next
 
         ' With the default of 96, the factor is 1.0; 120 gives 1.25 and 144 gives 1.5.
-        DPIFactor = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\Desktop\WindowMetrics", _
-                                "AppliedDPI", 96) / 96
-        BeginnerMode = GetRegBool(RegistrySections.HKCU_SYTEBEX, RK_BEGINNER_MODE, False)
-        UseRecycleBin = GetRegBool(RegistrySections.HKCU_SYTEBEX, RK_USE_RECYCLE_BIN, True)
-        TransliteByGOST = GetRegBool(RegistrySections.HKCU_OSS, RK_TRANSLITE_BY_GOST, True)
+        DPIFactor = If(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Control Panel\Desktop\WindowMetrics", _
+                                "AppliedDPI", 96), 96) / 96
+        BeginnerMode = GetRegBool(RegistrySections.REG_SETTINGS, RK_BEGINNER_MODE, False)
+        UseRecycleBin = GetRegBool(RegistrySections.REG_SETTINGS, RK_USE_RECYCLE_BIN, True)
+        TransliteByGOST = GetRegBool(RegistrySections.REG_SETTINGS, RK_TRANSLITE_BY_GOST, True)
         ' Must run after BeginnerMode is read, because beginner mode forces the idle priority.
         LoadPriorityClass()
         Audio.mMP3.GetLAMEVersion()
-        LngFile = GetRegStr(RegistrySections.HKCU_SYTEBEX, RK_LNG_FILE)
-        EnableLngFile = GetRegBool(RegistrySections.HKCU_SYTEBEX, RK_LNG_ENABLED, False)
+        LngFile = GetRegStr(RegistrySections.REG_SETTINGS, RK_LNG_FILE)
+        EnableLngFile = GetRegBool(RegistrySections.REG_SETTINGS, RK_LNG_ENABLED, False)
         ' The language file is loaded only when it is enabled and the file exists.
         If EnableLngFile Then
             If My.Computer.FileSystem.FileExists(LngFile) Then GUI.mGUI.LoadLngFile(LngFile)
         End If
-        AlphaEnabled = GetRegBool(RegistrySections.HKCU_SYTEBEX, RK_ALPHA_ENABLED, False)
-        AlphaLevel = GetRegInt(RegistrySections.HKCU_SYTEBEX, RK_ALPHA_LEVEL, 240)
+        AlphaEnabled = GetRegBool(RegistrySections.REG_SETTINGS, RK_ALPHA_ENABLED, False)
+        AlphaLevel = GetRegInt(RegistrySections.REG_SETTINGS, RK_ALPHA_LEVEL, 240)
         ' Caps the level at 255, the top of the byte range.
         If AlphaLevel > 255 Then
             AlphaLevel = 255
         End If
         GUI.mGUI.LoadInterfaceTheme()
-        UseProxy = GetRegBool(RegistrySections.HKCU_SYTEBEX, RK_PROXY_ENABLED, False)
-        ProxyServer = GetRegStr(RegistrySections.HKCU_SYTEBEX, RK_PROXY_SERVER)
-        ProxyPort = GetRegInt(RegistrySections.HKCU_SYTEBEX, RK_PROXY_PORT, 0)
+        UseProxy = GetRegBool(RegistrySections.REG_SETTINGS, RK_PROXY_ENABLED, False)
+        ProxyServer = GetRegStr(RegistrySections.REG_SETTINGS, RK_PROXY_SERVER)
+        ProxyPort = GetRegInt(RegistrySections.REG_SETTINGS, RK_PROXY_PORT, 0)
         ' Even when enabled, the proxy is turned off if the server is empty or the port is 0.
         If Len(ProxyServer) = 0 Or ProxyPort = 0 Then UseProxy = False
     End Sub
@@ -138,7 +138,7 @@ Friend Structure cSettings
                 PriorityClass = ProcessPriority.IDLE
                 Return PriorityClass
             End If
-            Dim stPriorityClass As String = GetRegStr(RegistrySections.HKCU_SYTEBEX, RK_PRIORITY, Nothing)
+            Dim stPriorityClass As String = GetRegStr(RegistrySections.REG_SETTINGS, RK_PRIORITY, Nothing)
             ' Names match case-insensitively, so "idle" and "IDLE" both count. A missing or
             ' unknown name falls back to idle.
             If StrComp(stPriorityClass, IDLE_PRIORITY_CLASS_NAME, CompareMethod.Text) = 0 Then

@@ -122,7 +122,7 @@ Friend Module mPublic
     ''' <param name="iSection">HKEY_CURRENT_USER path</param>
     ''' <param name="sKeyName">Key name</param>
     ''' <param name="sDefValue">Default value when Key is not found</param>
-    Friend Function GetRegStr(ByVal iSection As RegistrySections, ByRef sKeyName As String, ByVal sDefValue As String) As String
+    Friend Function GetRegStr(ByVal iSection As RegistrySections, ByRef sKeyName As String, Optional ByVal sDefValue As String = Nothing) As String
         Try
             Select Case iSection
                 Case RegistrySections.REG_SETTINGS ' 1

@@ -122,25 +122,25 @@ Friend Class frmAlbumArt
 
         Call ReloadCaptionsAndColors()
 
-        Me.Left = GetRegInt(RegistrySections.GUI, RK_ALBUMART_LEFT, 100)
-        Me.Top = GetRegInt(RegistrySections.GUI, RK_ALBUMART_TOP, 100)
-        Me.Width = GetRegInt(RegistrySections.GUI, RK_ALBUMART_WIDTH, 200)
-        Me.Height = GetRegInt(RegistrySections.GUI, RK_ALBUMART_HEIGHT, 200)
+        Me.Left = GetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_LEFT, 100)
+        Me.Top = GetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_TOP, 100)
+        Me.Width = GetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_WIDTH, 200)
+        Me.Height = GetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_HEIGHT, 200)
 
         ' TopMost defaults to on when the key is absent. A stored False leaves the form's current
         ' setting unchanged.
-        If GetRegBool(RegistrySections.GUI, RK_ALBUMART_TOPMOST, True) Then Me.TopMost = True
+        If GetRegBool(RegistrySections.REG_WINDOWS, RK_ALBUMART_TOPMOST, True) Then Me.TopMost = True
         tsmAlwaysOnTop.Checked = Me.TopMost
     End Sub
 
     Private Sub frmAlbumArt_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         On Error Resume Next
 
-        SetRegInt(RegistrySections.GUI, RK_ALBUMART_LEFT, Me.Left)
-        SetRegInt(RegistrySections.GUI, RK_ALBUMART_TOP, Me.Top)
-        SetRegInt(RegistrySections.GUI, RK_ALBUMART_WIDTH, Me.Width)
-        SetRegInt(RegistrySections.GUI, RK_ALBUMART_HEIGHT, Me.Height)
-        SetRegBool(RegistrySections.GUI, RK_ALBUMART_TOPMOST, Me.TopMost)
+        SetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_LEFT, Me.Left)
+        SetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_TOP, Me.Top)
+        SetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_WIDTH, Me.Width)
+        SetRegInt(RegistrySections.REG_WINDOWS, RK_ALBUMART_HEIGHT, Me.Height)
+        SetRegBool(RegistrySections.REG_WINDOWS, RK_ALBUMART_TOPMOST, Me.TopMost)
     End Sub
 
     Private Sub frmAlbumArt_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize

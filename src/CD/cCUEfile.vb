@@ -12,9 +12,7 @@ Namespace CD
 ''' Reads and writes cue sheets for the collection tool. Files and tracks are 1-based, and a sheet
 ''' can be written only after a successful ReadCUE.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("6e1c825a-8fc7-4222-92bb-e02a9a51003a"), _
- System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None), _
- Microsoft.VisualBasic.ComClass("6e1c825a-8fc7-4222-92bb-e02a9a51003a", "e98ab739-3c20-4e4c-be97-93b290fd215e", "2457c80f-73e2-400a-8a5a-9db96b2ede6a")> _
+<Microsoft.VisualBasic.ComClass("6e1c825a-8fc7-4222-92bb-e02a9a51003a", "e98ab739-3c20-4e4c-be97-93b290fd215e", "2457c80f-73e2-400a-8a5a-9db96b2ede6a")> _
 Public Class CCUEfile
 
 	''' <summary>

@@ -85,25 +85,25 @@ Friend Class frmCUEEditor
             HelpProvider1.HelpNamespace = prms.AppPathSL & prms.HelpFile
 
             ' Форма
-            Me.BackgroundImage = GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_EDIT_CUE, Me.BackgroundImage)
+            Me.BackgroundImage = GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_CUE_EDIT, Me.BackgroundImage)
 
             ' Рамка окна
-            imgTF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_FRAME_TF, My.Resources.Img_FrameTF)
-            imgRT.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_FRAME_RT, My.Resources.Img_FrameRT)
-            imgLF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_FRAME_LF, My.Resources.Img_FrameLF)
-            imgRF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_FRAME_RF, My.Resources.Img_FrameRF)
-            imgLB.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_FRAME_LB, My.Resources.Img_FrameLB)
-            imgBF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_FRAME_BF, My.Resources.Img_FrameBF)
-            imgRB.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.IMG_FRAME_RB, My.Resources.Img_FrameRB)
+            imgTF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_FRAME_TOP_FILL, My.Resources.Img_FrameTF)
+            imgRT.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_FRAME_RIGHT_TOP, My.Resources.Img_FrameRT)
+            imgLF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_FRAME_LEFT_FILL, My.Resources.Img_FrameLF)
+            imgRF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_FRAME_RIGHT_FILL, My.Resources.Img_FrameRF)
+            imgLB.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_FRAME_LEFT_BOTTOM, My.Resources.Img_FrameLB)
+            imgBF.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_FRAME_BOTTOM_FILL, My.Resources.Img_FrameBF)
+            imgRB.Image = mGUI.GetThemeImage(mGUI.THEME_BITMAP_IDS.BMP_FRAME_RIGHT_BOTTOM, My.Resources.Img_FrameRB)
 
             'Restore the form position
-            Me.Left = GetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_LEFT, 100)
-            Me.Top = GetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_TOP, 100)
+            Me.Left = GetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_LEFT, 100)
+            Me.Top = GetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_TOP, 100)
             ' The first run defaults to the working area less 200 px each way.
-            Me.Width = GetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_WIDTH, My.Computer.Screen.WorkingArea.Width - 200)
-            Me.Height = GetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_HEIGHT, My.Computer.Screen.WorkingArea.Height - 200)
+            Me.Width = GetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_WIDTH, My.Computer.Screen.WorkingArea.Width - 200)
+            Me.Height = GetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_HEIGHT, My.Computer.Screen.WorkingArea.Height - 200)
             ' Maximized is applied after the bounds, so un-maximizing returns to the saved size.
-            If GetRegBool(RegistrySections.FORM_POS, RK_CUE_EDITOR_MAXIMIZED, False) Then
+            If GetRegBool(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_MAXIMIZED, False) Then
                 Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
             End If
 
@@ -129,11 +129,11 @@ Friend Class frmCUEEditor
             ToolTip1.SetToolTip(btnSwapArtistAndTitle, mGUI.LS(40033, Nothing, Nothing, Nothing, Nothing, Nothing))
 
             ' Only the "any word" option is stored; the other radio button is always its opposite.
-            optAllFirstLettersCaps.Checked = CBool(GetRegBool(RegistrySections.CUEEditor_Settings, RK_TAGS_FirstCaps, True))
+            optAllFirstLettersCaps.Checked = CBool(GetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_FirstCaps, True))
             optFirstLetterCaps.Checked = Not optAllFirstLettersCaps.Checked
 
             ' Изменять все столбцы или только выделенный
-            If CBool(GetRegBool(RegistrySections.CUEEditor_Settings, RK_TAGS_AllColumns, True)) Then
+            If CBool(GetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_AllColumns, True)) Then
                 chkUpdateAllColumns.CheckState = CheckState.Checked
             Else
                 chkUpdateAllColumns.CheckState = CheckState.Unchecked
@@ -289,17 +289,17 @@ Friend Class frmCUEEditor
         ' showed leaves the saved layout untouched.
         If Me.Visible Then
             'Save the form position and state
-            SetRegBool(RegistrySections.CUEEditor_Settings, RK_TAGS_FirstCaps, optAllFirstLettersCaps.Checked)
-            SetRegBool(RegistrySections.CUEEditor_Settings, RK_TAGS_AllColumns, (chkUpdateAllColumns.CheckState = CheckState.Checked))
+            SetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_FirstCaps, optAllFirstLettersCaps.Checked)
+            SetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_AllColumns, (chkUpdateAllColumns.CheckState = CheckState.Checked))
 
-            SetRegBool(RegistrySections.FORM_POS, RK_CUE_EDITOR_MAXIMIZED, Me.WindowState = FormWindowState.Maximized)
+            SetRegBool(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_MAXIMIZED, Me.WindowState = FormWindowState.Maximized)
             ' Bounds are stored only in the normal state, so a maximized size never replaces the
             ' restored one.
             If Me.WindowState = FormWindowState.Normal Then
-                SetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_LEFT, Me.Left)
-                SetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_TOP, Me.Top)
-                SetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_WIDTH, Me.Width)
-                SetRegInt(RegistrySections.FORM_POS, RK_CUE_EDITOR_HEIGHT, Me.Height)
+                SetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_LEFT, Me.Left)
+                SetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_TOP, Me.Top)
+                SetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_WIDTH, Me.Width)
+                SetRegInt(RegistrySections.REG_WINDOWS, RK_CUE_EDITOR_HEIGHT, Me.Height)
             End If
         End If
 

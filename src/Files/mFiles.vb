@@ -12,6 +12,10 @@ Friend Module mFiles
     '==== C O N S T A N T S ==( E N D )== 
 
     '==== E N U M S ==(START)== 
+    ''' <summary>Filter index of each kind of file dialog.</summary>
+    Friend Enum BrowseFileTypes As Integer
+        Cover = 1
+    End Enum
 
     '==== E N U M S ==( E N D )== 
 

@@ -118,6 +118,26 @@ Namespace GUI
 			COLOR_INACTIVECAPTION2 = 28
 		End Enum
 
+		''' <summary>Language string IDs of captions shared by several windows.</summary>
+		Friend Enum ALLLabels As Integer
+			ALBUM_ART = 33401
+		End Enum
+
+		''' <summary>Language string IDs of menu items.</summary>
+		Friend Enum MenuLabels As Integer
+			SELECT_ALBUMIMAGE_ON_TOP = 37101
+			SELECT_ALBUMIMAGE_HIDE = 37102
+			SELECT_ALBUMIMAGE_SAVE = 37103
+		End Enum
+
+		''' <summary>
+		''' Base of the file-dialog filters of the album-art picture types: the filter of MIME id n
+		''' is the language string _BMP + n.
+		''' </summary>
+		Friend Enum MIMELabels As Integer
+			_BMP = 36100
+		End Enum
+
 		Friend Const ALPHA_LEVEL_DEFAULT As Byte = 240
 		Friend Const ALPHA_DELAY As Long = 250
 

@@ -110,7 +110,7 @@ Module mStrings
     ''' <summary>
     ''' Empty input gives Nothing, never a lone "\".
     ''' </summary>
-    Friend Function AddSlash(ByRef sPath As String) As String
+    <System.Runtime.CompilerServices.Extension()> Friend Function AddSlash(ByRef sPath As String) As String
         On Error Resume Next
         If Len(sPath) > 0 Then
             If StrComp(Microsoft.VisualBasic.Right(sPath, 1), "\") = 0 Then
@@ -622,7 +622,7 @@ NextStep1:
 
     End Function
 
-    Friend Function RemoveBoundaries(ByRef Source As String, ByRef StartSymbol As Char, ByRef EndSymbol As Char) As String
+    <System.Runtime.CompilerServices.Extension()> Friend Function RemoveBoundaries(ByRef Source As String, ByRef StartSymbol As Char, ByRef EndSymbol As Char) As String
         'если <String> начинается на <StartSymbol as Char> и заканчивается на <EndSymbol as Char>
         On Error Resume Next
         Dim strSource As String = Source.Trim
