@@ -1,6 +1,5 @@
 Imports SYTEBEX.Wrappers
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Starts the library the way the host does, once per test run, in its own registry key and temp folder.</summary>
 Friend Module Helpers
