@@ -71,6 +71,7 @@ Namespace AxXtremeReportControl
         Private WithEvents m_Columns As New ReportColumns
         Private m_CustomDraw As Boolean
         Private m_Populating As Boolean
+        Private m_Refused As Boolean
 
         Public Event BeforeDrawRow(ByVal sender As Object, ByVal e As _DReportControlEvents_BeforeDrawRowEvent)
         Public Event ColumnOrderChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -247,6 +248,7 @@ Namespace AxXtremeReportControl
         End Sub
 
         Private Sub m_Grid_CellValuePushed(ByVal sender As Object, ByVal e As DataGridViewCellValueEventArgs) Handles m_Grid.CellValuePushed
+            If m_Refused Then Exit Sub
             Dim oItem As ReportRecordItem = ItemAt(e.RowIndex, e.ColumnIndex)
             If oItem IsNot Nothing Then oItem.Value = e.Value
         End Sub
@@ -256,13 +258,20 @@ Namespace AxXtremeReportControl
             If oItem Is Nothing OrElse Not oItem.Focusable Then e.Cancel = True
         End Sub
 
+        ' A refused value is not pushed into the record.
         Private Sub m_Grid_CellValidating(ByVal sender As Object, ByVal e As DataGridViewCellValidatingEventArgs) Handles m_Grid.CellValidating
+            m_Refused = False
             If Not m_Grid.IsCurrentCellInEditMode Then Exit Sub
             Dim oItem As ReportRecordItem = ItemAt(e.RowIndex, e.ColumnIndex)
             If Object.Equals(CStr(oItem.Value), CStr(e.FormattedValue)) Then Exit Sub
             Dim oArgs As New _DReportControlEvents_ValueChangingEvent(Rows.Row(e.RowIndex), oItem, ColumnAt(e.ColumnIndex), e.FormattedValue)
             RaiseEvent ValueChanging(Me, oArgs)
+            m_Refused = oArgs.cancel
             If oArgs.cancel Then m_Grid.CancelEdit()
+        End Sub
+
+        Private Sub m_Grid_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles m_Grid.CellEndEdit
+            m_Refused = False
         End Sub
 
         Private Sub m_Grid_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles m_Grid.CellFormatting
