@@ -20,4 +20,13 @@ Public Class FileDialogTests
         OnNextTick(Sub() Application.OpenForms.Cast(Of Form)().Last().Close())
         Assert.Null(App().Files.BrowseForFile(0, "Open", "MP3|*.mp3", 1, "", "mp3", Win(sFolder)))
     End Sub
+
+    <Fact>
+    Public Sub BrowseForFolder_ReturnsTheChosenFolder()
+        Dim sFolder As String = NewFolder()
+        OnNextTick(Sub() Application.OpenForms.Cast(Of Form)().Last().Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
+        Assert.Equal(sFolder, App().Files.BrowseForFolder(0, "Pick", Win(sFolder)).Replace("\", "/"))
+        OnNextTick(Sub() Application.OpenForms.Cast(Of Form)().Last().Controls.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick())
+        Assert.Null(App().Files.BrowseForFolder(0, "Pick", Win(sFolder)))
+    End Sub
 End Class
