@@ -130,4 +130,24 @@ Public Class CUEEditorTests
         Assert.Equal("00:00:00", oCue.Tracks(2).Pause.TimeString)
         Assert.Equal("00:02:00", oCue.Tracks(2).PreGap.TimeString)
     End Sub
+
+    <Fact>
+    Public Sub FindFiles_AsksForEachMissingAudioFile()
+        Dim sFile As String = CDTests.WriteSheet()
+        Dim sFound As String = IO.Path.Combine(NewFolder(), "found.wav")
+        IO.File.WriteAllText(sFound, "")
+        Edit(sFile, Sub(frm)
+                        ' The first file is found, the second dialog is cancelled: the button stays.
+                        OnNextTick(Sub()
+                                       FileDialogTests.Answer(sFound)
+                                       OnNextTick(Sub() Application.OpenForms.Cast(Of Form)().Last().Close())
+                                   End Sub)
+                        frm.btnFindFiles.PerformClick()
+                        Assert.True(frm.btnFindFiles.Visible)
+                        OnNextTick(Sub() FileDialogTests.Answer(sFound))
+                        frm.btnFindFiles.PerformClick()
+                        Assert.False(frm.btnFindFiles.Visible)
+                        frm.btnCancel.PerformClick()
+                    End Sub)
+    End Sub
 End Class
