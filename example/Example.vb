@@ -15,6 +15,7 @@ Module Example
         Dim sAppPath As String = Replace(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c, "\"c), "/", "\")
         Dim sTempPath As String = Replace(IO.Path.Combine(IO.Path.GetTempPath(), "SYTEBEX"), "/", "\")
 
+        ' COM finds the library from its registration; here it is loaded first, then asked for by name.
         Reflection.Assembly.Load("SYTEBEX")
         Dim oSytebex As Object = CreateObject("SYTEBEX.Wrappers.cGlobalCOMWrapper")
         oSytebex.InitApp(SYTEBEX.mPublic.MY_APP_NAME, SYTEBEX.mPublic.MY_APP_VERSION, sAppPath, sTempPath, SYTEBEX.mPublic.MY_APP_REGPATH)
