@@ -51,8 +51,9 @@ Namespace CD
         Get
             Dim asOffsets() As String = Split(m_TOC, " ")
             Dim iTracks As Integer = UBound(asOffsets)
+            Dim iLeadOut As Integer = CInt(asOffsets(iTracks))
             ReDim Preserve asOffsets(iTracks - 1)
-            Return MediaID & "+" & iTracks & "+" & Join(asOffsets, "+") & "+" & CInt(Split(m_TOC, " ")(iTracks)) \ 75
+            Return MediaID & "+" & iTracks & "+" & Join(asOffsets, "+") & "+" & iLeadOut \ 75
         End Get
     End Property
 

@@ -214,6 +214,11 @@ Namespace AxXtremeReportControl
             Return oRecord.Item(iItem)
         End Function
 
+        ''' <summary>The ActiveX shift mask of the modifier keys: 1 Shift, 2 Ctrl, 4 Alt.</summary>
+        Private Shared Function ShiftMask(ByVal Modifiers As Keys) As Short
+            Return CShort(If((Modifiers And Keys.Shift) <> 0, 1, 0) Or If((Modifiers And Keys.Control) <> 0, 2, 0) Or If((Modifiers And Keys.Alt) <> 0, 4, 0))
+        End Function
+
         Private Shared Function OleColor(ByVal Value As UInteger) As Color
             Return ColorTranslator.FromOle(CInt(Value And &HFFFFFFUI))
         End Function
@@ -287,8 +292,7 @@ Namespace AxXtremeReportControl
         End Sub
 
         Private Sub m_Grid_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles m_Grid.KeyDown
-            Dim iShift As Short = CShort(If(e.Shift, 1, 0) Or If(e.Control, 2, 0) Or If(e.Alt, 4, 0))
-            RaiseEvent KeyDownEvent(Me, New _DReportControlEvents_KeyDownEvent(CShort(e.KeyCode), iShift))
+            RaiseEvent KeyDownEvent(Me, New _DReportControlEvents_KeyDownEvent(CShort(e.KeyCode), ShiftMask(e.Modifiers)))
             ' Enter is the caller's to handle, as in the ActiveX; the grid does not move down on it.
             If e.KeyCode = Keys.Return Then e.Handled = True
         End Sub
@@ -300,8 +304,7 @@ Namespace AxXtremeReportControl
                 Case MouseButtons.Right : iButton = 2
                 Case MouseButtons.Middle : iButton = 4
             End Select
-            Dim iShift As Short = CShort(If((ModifierKeys And Keys.Shift) <> 0, 1, 0) Or If((ModifierKeys And Keys.Control) <> 0, 2, 0) Or If((ModifierKeys And Keys.Alt) <> 0, 4, 0))
-            RaiseEvent MouseDownEvent(Me, New _DReportControlEvents_MouseDownEvent(iButton, iShift, e.X, e.Y))
+            RaiseEvent MouseDownEvent(Me, New _DReportControlEvents_MouseDownEvent(iButton, ShiftMask(ModifierKeys), e.X, e.Y))
         End Sub
 
         Private Sub m_Grid_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs) Handles m_Grid.CurrentCellChanged
