@@ -522,7 +522,7 @@ Friend Class frmCUEEditor
                     Me.Text = mGUI.LS(35002, Nothing, Nothing, Nothing, Nothing, Nothing) & ": " & m_File
                     txtAlbum.Text = m_CUE.Title
                     txtArtist.Text = m_CUE.Performer
-                    txtYear.Text = m_CUE.Year
+                    txtYear.Text = If(m_CUE.Year, "")
 
                     For iIdx = 1 To m_CUE.TracksCount
                         ' Формируем название трека

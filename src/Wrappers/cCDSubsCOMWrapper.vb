@@ -51,11 +51,11 @@ Public Class cCDSubsCOMWrapper
 
     ''' <summary>
     ''' Opens the CUE editor on the sheet and returns when it closes. The result is the editor's OK:
-    ''' whether the sheet could be read.
+    ''' whether the sheet could be read. A sheet the editor cannot take is not shown.
     ''' </summary>
     Public Function EditCUE(ByRef File As String, Optional ByVal LockEdits As Boolean = False) As Boolean
         Using frm As New frmCUEEditor(File, LockEdits)
-            frm.ShowDialog()
+            If frm.OK Then frm.ShowDialog()
             Return frm.OK
         End Using
     End Function

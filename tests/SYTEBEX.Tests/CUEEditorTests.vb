@@ -63,6 +63,34 @@ Public Class CUEEditorTests
     End Sub
 
     <Fact>
+    Public Sub EditCUE_OpensASheetWithoutADateAndShowsNoEditorForAMissingOne()
+        Dim sFile As String = IO.Path.Combine(NewFolder(), "album.cue")
+        IO.File.WriteAllText(sFile, "PERFORMER ""A""" & vbCrLf & "TITLE ""B""" & vbCrLf & "FILE ""missing.wav"" WAVE" & vbCrLf &
+                             "  TRACK 01 AUDIO" & vbCrLf & "    TITLE ""One""" & vbCrLf & "    INDEX 01 00:00:00" & vbCrLf)
+        Assert.True(Edit(Win(sFile), Sub(frm)
+                                         Assert.Equal("", frm.txtYear.Text)
+                                         Assert.Equal("One", Grid(frm)(GridColumn(frm, "Название"), 0).Value)
+                                         TypeInto(frm, 0, "Название", "Uno")
+                                         frm.btnOK.PerformClick()
+                                     End Sub))
+        Assert.Equal("Uno", New CCUEfile(Win(sFile)).Tracks(1).Title)
+
+        ' A missing sheet: the message is closed, and no editor may open after it.
+        Dim iEditors As Integer = 0
+        Dim oCloser As New Timer With {.Interval = 50}
+        AddHandler oCloser.Tick, Sub()
+                                     For Each frm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If TypeOf frm Is frmCUEEditor Then iEditors += 1
+                                         frm.Close()
+                                     Next
+                                 End Sub
+        oCloser.Start()
+        Assert.False(App().CD.EditCUE(Win(sFile) & ".missing"))
+        oCloser.Stop()
+        Assert.Equal(0, iEditors)
+    End Sub
+
+    <Fact>
     Public Sub EditCUE_CancelLeavesTheSheet()
         Dim sFile As String = CDTests.WriteSheet()
         Dim abBefore() As Byte = IO.File.ReadAllBytes(sFile)
