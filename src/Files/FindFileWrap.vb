@@ -28,7 +28,7 @@ Namespace Files
     '==== E N U M S ==( E N D )== 
 
     '==== F U N C T I O N S ==( P R O T O T Y P E S )== 
-    <DllImport("kernel32.dll", EntryPoint:="FindFirstFile", CharSet:=CharSet.Auto, SetLastError:=True)> Public Shared Function FindFirstFile(<MarshalAs(UnmanagedType.VBByRefStr)> ByRef fileName As String, <[In](), Out()> ByVal findFileData As FindData) As IntPtr
+    <DllImport("kernel32.dll", EntryPoint:="FindFirstFile", CharSet:=CharSet.Auto, SetLastError:=True)> Public Shared Function FindFirstFile(ByVal fileName As String, <[In](), Out()> ByVal findFileData As FindData) As IntPtr
     End Function
     ''' <summary>
     ''' Continues a search opened by FindFirstFile. SetLastError lets Marshal.GetLastWin32Error
