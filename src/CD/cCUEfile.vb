@@ -66,6 +66,8 @@ Public Class CCUEfile
 		m_Title = vbNullString
 		m_Year = vbNullString
 		m_CatalogID = vbNullString
+		m_DiscID = vbNullString
+		m_Genre = vbNullString
 		m_FilesCount = 0
 		' Only slots 1 to 100 are used, because the counts start at 1. A 101st FILE or TRACK
 		' raises an error, which the reader's outer handler turns into a failed load.
@@ -432,7 +434,7 @@ Public Class CCUEfile
 		sDestFilePath = CUEFilePath + ".tmp"
 
 		Try
-			oStream = New System.IO.FileStream(sDestFilePath, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write, System.IO.FileShare.None)
+			oStream = New System.IO.FileStream(sDestFilePath, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.None)
 		Catch ex As Exception
 			ErrMsg(ex.Message)
 			If My.Computer.FileSystem.FileExists(sDestFilePath) = True Then

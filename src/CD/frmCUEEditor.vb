@@ -276,8 +276,8 @@ Friend Class frmCUEEditor
         ' Snaps the window to a working-area edge when it is within 10 px of it.
         If Math.Abs(Me.Left - My.Computer.Screen.WorkingArea.Left) < 10 Then Me.Left = My.Computer.Screen.WorkingArea.Left
         If Math.Abs(Me.Top - My.Computer.Screen.WorkingArea.Top) < 10 Then Me.Top = My.Computer.Screen.WorkingArea.Top
-        If Math.Abs(Me.Left + Me.Width - My.Computer.Screen.WorkingArea.Width) < 10 Then Me.Left = My.Computer.Screen.WorkingArea.Width - Me.Width
-        If Math.Abs(Me.Top + Me.Height - My.Computer.Screen.WorkingArea.Height) < 10 Then Me.Top = My.Computer.Screen.WorkingArea.Height - Me.Height
+        If Math.Abs(Me.Left + Me.Width - My.Computer.Screen.WorkingArea.Right) < 10 Then Me.Left = My.Computer.Screen.WorkingArea.Right - Me.Width
+        If Math.Abs(Me.Top + Me.Height - My.Computer.Screen.WorkingArea.Bottom) < 10 Then Me.Top = My.Computer.Screen.WorkingArea.Bottom - Me.Height
 
     End Sub
 
@@ -403,6 +403,9 @@ Friend Class frmCUEEditor
 
         On Error Resume Next
 
+        ' A locked editor saves nothing, whichever key asks for OK.
+        If m_LockEdits Then Exit Sub
+
         ' Сохраняем значения в файл
         m_CUE.Performer = txtArtist.Text
         m_CUE.Title = txtAlbum.Text
@@ -421,8 +424,8 @@ Friend Class frmCUEEditor
             m_CUE.Tracks(iIdx).PostGap.ParseTimeString(CStr(rcList.Records.Record(iIdx - 1).Item(ListColumns.COL_POSTGAP).Value))
         Next iIdx
 
-        ' Сохраняем написанное в файл
-        Call m_CUE.WriteCUE(m_File)
+        ' Сохраняем написанное в файл. WriteCUE has shown why it failed, and the editor stays open.
+        If Not m_CUE.WriteCUE(m_File) Then Exit Sub
 
         Me.Close()
     End Sub
@@ -438,6 +441,7 @@ Friend Class frmCUEEditor
             For iIdx = 1 To rcList.Records.Count
                 rcList.Records.Record(iIdx - 1).Item(ListColumns.COL_ARTIST).Value = txtArtist.Text
             Next iIdx
+            rcList.Populate()
             rcList.Focus()
         End If
 
@@ -768,7 +772,7 @@ Friend Class frmCUEEditor
                     Case ListColumns.COL_ARTIST, ListColumns.COL_TITLE
                         ' Artist and title are cleared to Nothing; Populate redraws the emptied
                         ' cell.
-                        rcList.Records.Record(rcList.FocusedRow.Index).Item(rcList.FocusedColumn.Index).Value = Nothing
+                        rcList.FocusedRow.Record.Item(rcList.FocusedColumn.Index).Value = Nothing
                         rcList.Populate()
                         ' Moves focus down a row so repeated Delete clears a column cell by cell.
                         If rcList.FocusedRow.Index < rcList.Rows.Count Then VB6.Support.SendKeys("{Down}", False)
@@ -776,7 +780,7 @@ Friend Class frmCUEEditor
                     Case ListColumns.COL_PAUSE, ListColumns.COL_PREGAP, ListColumns.COL_POSTGAP
                         ' Timing cells are reset to "00:00:00" rather than emptied, so they still
                         ' match the ##:##:## rule. START, number and file cells ignore Delete.
-                        rcList.Records.Record(rcList.FocusedRow.Index).Item(rcList.FocusedColumn.Index).Value = "00:00:00"
+                        rcList.FocusedRow.Record.Item(rcList.FocusedColumn.Index).Value = "00:00:00"
                         rcList.Populate()
                         If rcList.FocusedRow.Index < rcList.Rows.Count Then VB6.Support.SendKeys("{Down}", False)
                 End Select

@@ -21,7 +21,7 @@ Public Class CUEEditorTests
     End Sub
 
     ''' <summary>Opens the editor on the sheet, runs the action in it, and returns what EditCUE returned.</summary>
-    Private Shared Function Edit(ByVal sFile As String, ByVal Action As Action(Of frmCUEEditor)) As Boolean
+    Private Shared Function Edit(ByVal sFile As String, ByVal Action As Action(Of frmCUEEditor), Optional ByVal LockEdits As Boolean = False) As Boolean
         Dim oError As Exception = Nothing
         OnNextTick(Sub()
                        Dim frm As frmCUEEditor = Application.OpenForms.OfType(Of frmCUEEditor)().Single()
@@ -32,7 +32,7 @@ Public Class CUEEditorTests
                            frm.Close()
                        End Try
                    End Sub)
-        Edit = App().CD.EditCUE(sFile)
+        Edit = App().CD.EditCUE(sFile, LockEdits)
         If oError IsNot Nothing Then Throw New Exception("In the editor", oError)
     End Function
 
@@ -96,6 +96,33 @@ Public Class CUEEditorTests
         Dim abBefore() As Byte = IO.File.ReadAllBytes(sFile)
         Edit(sFile, Sub(frm)
                         TypeInto(frm, 0, "Название", "Changed")
+                        frm.btnCancel.PerformClick()
+                    End Sub)
+        Assert.Equal(abBefore, IO.File.ReadAllBytes(sFile))
+    End Sub
+
+    <Fact>
+    Public Sub EditCUE_SavesNothingWhenLockedAndStaysOpenWhenTheSheetCannotBeWritten()
+        Dim sFile As String = CDTests.WriteSheet()
+        Dim abBefore() As Byte = IO.File.ReadAllBytes(sFile)
+        ' Locked: OK is off, and neither Shift+Enter on the form nor Ctrl+Enter in the grid saves.
+        Edit(sFile, Sub(frm)
+                        Assert.False(frm.btnOK.Enabled)
+                        GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {New KeyEventArgs(Keys.Return Or Keys.Shift)})
+                        PressKey(frm, Keys.Return Or Keys.Control)
+                        Assert.True(frm.Visible)
+                        frm.btnCancel.PerformClick()
+                    End Sub, True)
+        Assert.Equal(abBefore, IO.File.ReadAllBytes(sFile))
+
+        ' The temporary file can't be made: the error is shown and the edits stay in the open editor.
+        IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetDirectoryName(sFile.Replace("\", "/")), "album.cue.tmp"))
+        Edit(sFile, Sub(frm)
+                        TypeInto(frm, 0, "Название", "Changed")
+                        OnNextTick(Sub() Application.OpenForms.Cast(Of Form)().Last().Close())
+                        frm.btnOK.PerformClick()
+                        Assert.True(frm.Visible)
+                        Assert.Equal("Changed", Grid(frm)(GridColumn(frm, "Название"), 0).Value)
                         frm.btnCancel.PerformClick()
                     End Sub)
         Assert.Equal(abBefore, IO.File.ReadAllBytes(sFile))
