@@ -418,12 +418,12 @@ Module mCD
 										ElseIf (InStr(1, currentLine, "DTITLE=", CompareMethod.Text) > 0) Then
 											sTrackNames &= Mid(currentLine, 8, currentLineLength - 7)
 											' DTITLE is split on " / " into artist and album. An
-											' empty album falls back to the artist, and an empty
-											' artist becomes Nothing.
+											' empty or absent album falls back to the artist, and
+											' an empty artist becomes Nothing.
 											aryTrackNames = Split(sTrackNames, " / ")
 											GetCDInfoByToc.Artist = aryTrackNames(0)
 											If Len(GetCDInfoByToc.Artist) = 0 Or Err.Number > 0 Then GetCDInfoByToc.Artist = Nothing
-											GetCDInfoByToc.Album = aryTrackNames(1)
+											If UBound(aryTrackNames) > 0 Then GetCDInfoByToc.Album = aryTrackNames(1)
 											If Len(GetCDInfoByToc.Album) = 0 Or Err.Number > 0 Then GetCDInfoByToc.Album = GetCDInfoByToc.Artist
 										ElseIf (InStr(1, currentLine, "TTITLE", CompareMethod.Text) > 0) Then
 											idx = InStr(1, currentLine, "=")

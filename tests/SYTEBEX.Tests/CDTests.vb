@@ -58,6 +58,26 @@ Public Class CDTests
     End Sub
 
     <Fact>
+    Public Sub GetCDInfoByToc_DiscTitleWithoutSeparatorIsArtistAndAlbum()
+        ' The xmcd format lets DTITLE hold one name, for artist and album alike.
+        Dim sData As String = NewFolder()
+        Dim sDiscID As String = App().CD.GetCDMediaIDfromTOC("150 17000 34000")
+        IO.Directory.CreateDirectory(IO.Path.Combine(sData, "jazz"))
+        IO.File.WriteAllText(IO.Path.Combine(sData, "jazz", sDiscID), "DISCID=" & sDiscID & vbLf & "DTITLE=Sampler" & vbLf & "TTITLE0=One" & vbLf & "TTITLE1=Two" & vbLf)
+        Dim iPort As Integer = FreePort()
+        Dim oServer As Net.HttpListener = CddbServer.CddbServer.Start(iPort, sData)
+        Try
+            Dim oInfo As CCDDBAlbumInfo = App().CD.GetCDInfoByToc("150 17000 34000", "localhost:" & iPort, False, 0)
+            Assert.Equal(CCDDBAlbumInfo.CDDB_MATCH_CODE.MATCH_EXACT, oInfo.MatchCode)
+            Assert.Equal("Sampler", oInfo.Artist)
+            Assert.Equal("Sampler", oInfo.Album)
+            Assert.Equal("Two", oInfo.TrackNames(2))
+        Finally
+            oServer.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GetCDInfoByToc_CyrillicEntryIsReadAgainInUTF8()
         Dim oInfo As CCDDBAlbumInfo = App().CD.GetCDInfoByToc("150 20000 40000 60000", m_CDDB, False, 0)
         Assert.Equal(CCDDBAlbumInfo.CDDB_MATCH_CODE.MATCH_EXACT, oInfo.MatchCode)
@@ -150,6 +170,13 @@ Public Class CDTests
         Assert.Equal("04:00:00", oCue.Tracks(4).Indexes(1).TimeString)
         Assert.Equal("00:01:00", oCue.Tracks(4).PostGap.TimeString)
         Assert.Null(oCue.Tracks(5))
+
+        ' Read again from a sheet without genre and disc id: nothing of the first sheet is kept.
+        Dim sOther As String = IO.Path.Combine(NewFolder(), "other.cue")
+        IO.File.WriteAllText(sOther, "FILE ""a.wav"" WAVE" & vbCrLf & "  TRACK 01 AUDIO" & vbCrLf & "    INDEX 01 00:00:00" & vbCrLf)
+        Assert.True(oCue.ReadCUE(Win(sOther)))
+        Assert.Null(oCue.Genre)
+        Assert.Null(oCue.DiscID)
     End Sub
 
     <Fact>
