@@ -146,7 +146,7 @@ Friend Structure cSettings
             ElseIf StrComp(stPriorityClass, NORMAL_PRIORITY_CLASS_NAME, CompareMethod.Text) = 0 Then
                 PriorityClass = ProcessPriority.NORMAL
             ElseIf StrComp(stPriorityClass, HIGH_PRIORITY_CLASS_NAME, CompareMethod.Text) = 0 Then
-                PriorityClass = ProcessPriority.NORMAL
+                PriorityClass = ProcessPriority.HIGH
             Else
                 PriorityClass = ProcessPriority.IDLE
             End If

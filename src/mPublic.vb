@@ -99,14 +99,14 @@ Friend Module mPublic
             Select Case iSection
                 Case RegistrySections.REG_SETTINGS ' 1
                     ' A missing value name yields iDefValue. A missing key yields Nothing, which
-                    ' CInt turns into 0.
-                    Return CInt(My.Computer.Registry.GetValue(prms.AppRegSettings, sKeyName, iDefValue))
+                    ' is replaced by iDefValue too.
+                    Return CInt(If(My.Computer.Registry.GetValue(prms.AppRegSettings, sKeyName, iDefValue), iDefValue))
                 Case RegistrySections.REG_WINDOWS ' 2
-                    Return CInt(My.Computer.Registry.GetValue(prms.AppRegWindows, sKeyName, iDefValue))
+                    Return CInt(If(My.Computer.Registry.GetValue(prms.AppRegWindows, sKeyName, iDefValue), iDefValue))
                 Case RegistrySections.REG_HISTORY
-                    Return CInt(My.Computer.Registry.GetValue(prms.AppRegHistory, sKeyName, iDefValue))
+                    Return CInt(If(My.Computer.Registry.GetValue(prms.AppRegHistory, sKeyName, iDefValue), iDefValue))
                 Case RegistrySections.REG_THEME
-                    Return CInt(My.Computer.Registry.GetValue(prms.AppRegTheme, sKeyName, iDefValue))
+                    Return CInt(If(My.Computer.Registry.GetValue(prms.AppRegTheme, sKeyName, iDefValue), iDefValue))
                 Case Else
                     Debug.Assert(1 = 0)
                     GetRegInt = iDefValue
@@ -127,13 +127,13 @@ Friend Module mPublic
             Select Case iSection
                 Case RegistrySections.REG_SETTINGS ' 1
                     ' CStr converts other stored types, e.g. a DWORD 5 is returned as "5".
-                    Return CStr(My.Computer.Registry.GetValue(prms.AppRegSettings, sKeyName, sDefValue))
+                    Return CStr(If(My.Computer.Registry.GetValue(prms.AppRegSettings, sKeyName, sDefValue), sDefValue))
                 Case RegistrySections.REG_WINDOWS ' 2
-                    Return CStr(My.Computer.Registry.GetValue(prms.AppRegWindows, sKeyName, sDefValue))
+                    Return CStr(If(My.Computer.Registry.GetValue(prms.AppRegWindows, sKeyName, sDefValue), sDefValue))
                 Case RegistrySections.REG_HISTORY
-                    Return CStr(My.Computer.Registry.GetValue(prms.AppRegHistory, sKeyName, sDefValue))
+                    Return CStr(If(My.Computer.Registry.GetValue(prms.AppRegHistory, sKeyName, sDefValue), sDefValue))
                 Case RegistrySections.REG_THEME
-                    Return CStr(My.Computer.Registry.GetValue(prms.AppRegTheme, sKeyName, sDefValue))
+                    Return CStr(If(My.Computer.Registry.GetValue(prms.AppRegTheme, sKeyName, sDefValue), sDefValue))
                 Case Else
                     Debug.Assert(1 = 0)
                     GetRegStr = sDefValue
@@ -153,13 +153,13 @@ Friend Module mPublic
                 Case RegistrySections.REG_SETTINGS ' 1
                     ' CBool accepts a DWORD, where 0 is False and any other number True, or the
                     ' text "True" or "False" that SetRegBool writes.
-                    Return CBool(My.Computer.Registry.GetValue(prms.AppRegSettings, sKeyName, bDefValue))
+                    Return CBool(If(My.Computer.Registry.GetValue(prms.AppRegSettings, sKeyName, bDefValue), bDefValue))
                 Case RegistrySections.REG_WINDOWS ' 2
-                    Return CBool(My.Computer.Registry.GetValue(prms.AppRegWindows, sKeyName, bDefValue))
+                    Return CBool(If(My.Computer.Registry.GetValue(prms.AppRegWindows, sKeyName, bDefValue), bDefValue))
                 Case RegistrySections.REG_HISTORY
-                    Return CBool(My.Computer.Registry.GetValue(prms.AppRegHistory, sKeyName, bDefValue))
+                    Return CBool(If(My.Computer.Registry.GetValue(prms.AppRegHistory, sKeyName, bDefValue), bDefValue))
                 Case RegistrySections.REG_THEME
-                    Return CBool(My.Computer.Registry.GetValue(prms.AppRegTheme, sKeyName, bDefValue))
+                    Return CBool(If(My.Computer.Registry.GetValue(prms.AppRegTheme, sKeyName, bDefValue), bDefValue))
                 Case Else
                     Debug.Assert(1 = 0)
                     GetRegBool = bDefValue
@@ -377,9 +377,11 @@ Friend Module mPublic
             myProcessStartInfo.UseShellExecute = False
             Dim myProcess As New Process
             ' Process.Start replaces the instance created above; only its output stream is handed
-            ' back.
+            ' back. The process object is released then, and the stream stays open.
             myProcess = Process.Start(myProcessStartInfo)
-            Return myProcess.StandardOutput
+            Using myProcess
+                Return myProcess.StandardOutput
+            End Using
         Catch ex As Exception
             ExMsg(ex, "ShellConsoleAppAndGetResults", True)
             Return Nothing

@@ -255,10 +255,9 @@ Namespace GUI
 							' skipped.
 							If Index > 0 And Index < 10 Then
 								Token = Left(line, Index - 1).Trim
-								' The value starts two characters after "=", so one character
-								' after "=" is always dropped. For "12= Hello": Len 9, Index 3,
-								' Right(line, 5) gives "Hello".
-								Value = Right(line, Len(line) - Index - 1).Trim
+								' The value is everything after "=", trimmed, so "12= Hello" and
+								' "12=Hello" both give "Hello", and "12=" gives an empty value.
+								Value = Mid(line, Index + 1).Trim
 								Value = RemoveBoundaries(Value, """"c, """"c)
 								Dim i As Integer
 								Try
@@ -271,7 +270,7 @@ Namespace GUI
 								If i <> -1 Then
 									' A value starting with "#" is ignored, which keeps any string
 									' already loaded for that ID.
-									If Asc(Left(Value, 1)) <> Asc("#") Then
+									If Left(Value, 1) <> "#" Then
 										' Entry 1 becomes the help file name after loading, so
 										' anything from ">" onward is cut off.
 										If i = 1 Then
@@ -546,6 +545,7 @@ Namespace GUI
 				For iBmpKey As Integer = 1 To BITMAPS_COUNT
 					m_BitmapFiles(iBmpKey) = pLoadThemeBMP(m_BitmapRegKeys(iBmpKey))
 				Next
+				Return True
 			Catch ex As Exception
 				ExMsg(ex, "LoadInterfaceTheme", True)
 			End Try

@@ -14,16 +14,35 @@ Public Class StartupTests
         Assert.Equal("osmpx.chm", SYTEBEX.mPublic.prms.HelpFile)
         Assert.True(SYTEBEX.mPublic.prms.TransliteByGOST)
         Assert.Equal(1.0!, SYTEBEX.mPublic.prms.DPIFactor)
+        ' A stored priority is taken on ReloadSettings, "High" as high.
+        Try
+            My.Computer.Registry.SetValue(RegPath & "\Settings", "Priority", "High")
+            App().ReloadSettings()
+            Assert.Equal(cSettings.ProcessPriority.HIGH, SYTEBEX.mPublic.prms.PriorityClass)
+        Finally
+            My.Computer.Registry.CurrentUser.OpenSubKey(RegPath.Substring(18) & "\Settings", True).DeleteValue("Priority")
+            App().ReloadSettings()
+        End Try
+        Assert.Equal(cSettings.ProcessPriority.IDLE, SYTEBEX.mPublic.prms.PriorityClass)
     End Sub
 
     <Fact>
     Public Sub LoadLngFile_ReplacesNamedCaptionsAndKeepsTheOthers()
         App()
         Dim sFile As String = IO.Path.Combine(NewFolder(), "test.lng")
-        IO.File.WriteAllText(sFile, "; test file (UTF8)" & vbCrLf & "33306= Performer" & vbCrLf & "33307= #" & vbCrLf & "; 33308= Never" & vbCrLf, Text.Encoding.UTF8)
+        ' With or without a space after "=", quoted or not; an empty value is taken and the load goes on.
+        IO.File.WriteAllText(sFile, "; test file (UTF8)" & vbCrLf & "33306=Performer" & vbCrLf & "33307= #" & vbCrLf & "; 33308= Never" & vbCrLf &
+                             "33311=" & vbCrLf & "33312=""File""" & vbCrLf, Text.Encoding.UTF8)
+        ' A message shown by a failed load is closed, so that the test fails instead of waiting.
+        Dim oCloser As New Timer With {.Interval = 50}
+        AddHandler oCloser.Tick, Sub() Application.OpenForms.Cast(Of Form)().ToList().ForEach(Sub(f) f.Close())
         Try
+            oCloser.Start()
             App().LoadLngFile(sFile)
+            oCloser.Stop()
             Assert.Equal("Performer", mGUI.LS(33306))
+            Assert.True(String.IsNullOrEmpty(mGUI.LS(33311)))
+            Assert.Equal("File", mGUI.LS(33312))
             Assert.Equal("Альбом", mGUI.LS(33307))
             Assert.Equal("Год", mGUI.LS(33308))
             Assert.Equal("CDDB: на сервере cddb.example ничего не найдено", mGUI.LS(33116, "cddb.example"))
