@@ -218,7 +218,8 @@ NextStep1:
                         lB += 1 : i += 1
                     End If
                 Else
-                    b0 = b1
+                    ' b0 remembers ASCII only: the low byte of "Р" (0x0420) is that of a space.
+                    b0 = 0
                     bBuf(lB * 2) = b1
                     bBuf(lB * 2 + 1) = b2
                     lB += 1 : i += 1
@@ -278,7 +279,8 @@ NextStep1:
                         lB += 1 : i += 1
                     End If
                 Else
-                    b0 = b1
+                    ' b0 remembers ASCII only: the low byte of "Р" (0x0420) is that of a space.
+                    b0 = 0
                     bBuf(lB * 2) = b1
                     bBuf(lB * 2 + 1) = b2
                     lB += 1 : i += 1
@@ -516,7 +518,8 @@ NextStep1:
 
                     Select Case strThisPrev
                         Case " ", "-", "\", "/", ","
-                            strResult &= strThisPrev
+                            ' A separator that ended a space run was added on the pass before.
+                            If Right$(strResult, 1) <> strThisPrev Then strResult &= strThisPrev
                             ' The next should be capital
                             If Len(strWorkChar) > 0 AndAlso Asc(strWorkChar) <> 32 Then
                                 strResult &= strWorkChar.ToUpper

@@ -25,6 +25,8 @@ Public Class StringTests
         Assert.Equal("Rock 'N' Roll feat. The Band", oStrings.MCase("  rock 'n' ROLL ft. the band "))
         Assert.Equal("Don't Stop (Club Mix) vs Dj CD1", oStrings.MCase("don't stop (club mix) VS. dj cd1"))
         Assert.Equal("Кино - Группа Крови", oStrings.MCase("кино - группа крови"))
+        ' A hyphen after a space and before a letter is kept once.
+        Assert.Equal("Hello -World /Again", oStrings.MCase("hello -world /again"))
         Assert.Null(oStrings.MCase(""))
     End Sub
 
@@ -34,6 +36,8 @@ Public Class StringTests
         Assert.Equal("AC_DC_ Back In Black", oStrings.Str2FileName("AC/DC:  Back In Black?"))
         Assert.Equal("a\b_c", oStrings.Str2FileName("a\b*c", False))
         Assert.Equal("'Кино' Группа крови", oStrings.Str2FileName("""Кино"" Группа крови"))
+        ' "Р" is U+0420: its low byte is that of a space, and the space after it stays.
+        Assert.Equal("ВЕТЕР ПЕРЕМЕН", oStrings.Str2FileName("ВЕТЕР ПЕРЕМЕН"))
         Assert.Equal("My_Song_Vol_2", oStrings.Str2WebFileName("My Song, Vol.2"))
     End Sub
 
