@@ -102,6 +102,7 @@ Friend Class frmAlbumArt
             My.Computer.FileSystem.CopyFile(prms.AppTempPathSL & m_ExternalImageFile, sTargetFile, True)
             RaiseEvent EmbeddedCoverSaved(sTargetFile)
         Catch ex As Exception
+            ExMsg(ex, "SaveToFile", True)
         End Try
     End Sub
 
@@ -164,10 +165,10 @@ Friend Class frmAlbumArt
         If Math.Abs(Me.Left - My.Computer.Screen.WorkingArea.Left) < 10 Then Me.Left = My.Computer.Screen.WorkingArea.Left
         If Math.Abs(Me.Top - My.Computer.Screen.WorkingArea.Top) < 10 Then Me.Top = My.Computer.Screen.WorkingArea.Top
 
-        If Math.Abs(Me.Left + Me.Width - My.Computer.Screen.WorkingArea.Width) < 10 Then _
-            Me.Left = My.Computer.Screen.WorkingArea.Width - Me.Width
-        If Math.Abs(Me.Top + Me.Height - My.Computer.Screen.WorkingArea.Height) < 10 Then _
-            Me.Top = My.Computer.Screen.WorkingArea.Height - Me.Height
+        If Math.Abs(Me.Left + Me.Width - My.Computer.Screen.WorkingArea.Right) < 10 Then _
+            Me.Left = My.Computer.Screen.WorkingArea.Right - Me.Width
+        If Math.Abs(Me.Top + Me.Height - My.Computer.Screen.WorkingArea.Bottom) < 10 Then _
+            Me.Top = My.Computer.Screen.WorkingArea.Bottom - Me.Height
     End Sub
 
     Private Sub ResizeWnd(ByVal iSize As Integer)
@@ -363,9 +364,9 @@ Friend Class frmAlbumArt
             Dim sFile As String = Nothing
             Dim sName As String = Nothing
             ' Name order is cover, front, "Artist [Year] Album", "[Year] Album", "Artist - Album",
-            ' Album, and folder last. An empty year yields "Artist [] Album". Extensions are tried
-            ' as jpg, bmp, png.
-            Dim asPatterns As String() = {"cover", "front", sArtist & " [" & sYear & "] " & sAlbum, "[" & sYear & "] " & sAlbum, sArtist & " - " & sAlbum, sAlbum, My.Computer.FileSystem.GetName(sFile), "folder"}
+            ' Album, the track file's name, and folder last. An empty year yields "Artist [] Album".
+            ' Extensions are tried as jpg, bmp, png.
+            Dim asPatterns As String() = {"cover", "front", sArtist & " [" & sYear & "] " & sAlbum, "[" & sYear & "] " & sAlbum, sArtist & " - " & sAlbum, sAlbum, Path.GetFileNameWithoutExtension(sFilePath), "folder"}
             For iIndex As Integer = LBound(asPatterns) To UBound(asPatterns)
                 sName = asPatterns(iIndex) & ".jpg"
                 If pLoadArtFromFile(sDir & sName) Then Exit For

@@ -35,7 +35,7 @@ Namespace Files
     ''' report why a call failed, and the In and Out attributes copy the found entry back into the
     ''' caller's findFileData.
     ''' </summary>
-    <DllImport("kernel32.dll", EntryPoint:="FindNextFile", CharSet:=CharSet.Auto, SetLastError:=True)> Public Shared Function FindNextFile(ByVal hFindFile As Int32, <[In](), Out()> ByVal findFileData As FindData) As IntPtr
+    <DllImport("kernel32.dll", EntryPoint:="FindNextFile", CharSet:=CharSet.Auto, SetLastError:=True)> Public Shared Function FindNextFile(ByVal hFindFile As IntPtr, <[In](), Out()> ByVal findFileData As FindData) As Boolean
     End Function
     ''' <summary>
     ''' Closes a search handle returned by FindFirstFile. Each handle from a successful search must

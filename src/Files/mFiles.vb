@@ -98,6 +98,7 @@ Friend Module mFiles
                     Else ' Cancel
                         BrowseForFile = Nothing
                     End If
+                    .Dispose()
                 End With
             Else
                 ' Открытие файла
@@ -119,6 +120,7 @@ Friend Module mFiles
                     Else ' Cancel
                         BrowseForFile = Nothing
                     End If
+                    .Dispose()
                 End With
             End If
         Catch ex As Exception
@@ -166,6 +168,7 @@ Friend Module mFiles
                 Else ' Cancel
                     BrowseForFileHWnd = Nothing
                 End If
+                dlgOpenFile.Dispose()
             Else
                 ' Открытие файла
                 Dim dlgOpenFile As New OpenFileDialog
@@ -186,6 +189,7 @@ Friend Module mFiles
                 Else ' Cancel
                     BrowseForFileHWnd = Nothing
                 End If
+                dlgOpenFile.Dispose()
             End If
         Catch ex As Exception
             ExMsg(ex, "BrowseForFileHWnd", False)
@@ -199,20 +203,21 @@ Friend Module mFiles
     ''' <param name="StartFolder">Folder to start at or Nothing if none specified</param>
     Friend Function BrowseForFolder(ByVal hOwner As System.Windows.Forms.IWin32Window, ByRef Description As String, Optional ByRef StartFolder As String = Nothing) As String
         Try
-            Dim dlgFolder As New FolderBrowserDialog
-            ' Dialog setup
-            dlgFolder.SelectedPath = StartFolder
-            ' With StartFolder Nothing no folder is preselected. The New Folder button lets the
-            ' user create the target folder from the dialog.
-            dlgFolder.ShowNewFolderButton = True
-            dlgFolder.Description = Description
-            ' Init the dialog before showing
-            If dlgFolder.ShowDialog(hOwner) = DialogResult.OK Then
-                ' Returns the full path of the chosen folder; cancel or an error gives Nothing.
-                Return dlgFolder.SelectedPath ' Found
-            Else ' If press Cancel button
-                Return Nothing
-            End If
+            Using dlgFolder As New FolderBrowserDialog
+                ' Dialog setup
+                dlgFolder.SelectedPath = StartFolder
+                ' With StartFolder Nothing no folder is preselected. The New Folder button lets the
+                ' user create the target folder from the dialog.
+                dlgFolder.ShowNewFolderButton = True
+                dlgFolder.Description = Description
+                ' Init the dialog before showing
+                If dlgFolder.ShowDialog(hOwner) = DialogResult.OK Then
+                    ' Returns the full path of the chosen folder; cancel or an error gives Nothing.
+                    Return dlgFolder.SelectedPath ' Found
+                Else ' If press Cancel button
+                    Return Nothing
+                End If
+            End Using
         Catch ex As Exception
             ExMsg(ex, "BrowseForFolder", False)
             BrowseForFolder = Nothing
@@ -237,6 +242,7 @@ Friend Module mFiles
                 Else ' If press Cancel button
                     BrowseForFolderHWnd = Nothing
                 End If
+                .Dispose()
             End With
         Catch ex As Exception
             ExMsg(ex, "BrowseForFolderHWnd", False)

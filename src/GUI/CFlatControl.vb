@@ -207,10 +207,10 @@ Friend Class CFlatControl
 			' style was asked for.
 			If IsWindowEnabled(m_hWnd) = 0 Then
 				Draw3DRect(hDc, oldRc, mGUI.GetColorInt(mGUI.ColorIDs.EDIT_DISABLED), mGUI.GetColorInt(mGUI.ColorIDs.EDIT_DISABLED))
-				ReleaseDC(m_hWnd, hDc)
+				ReleaseDC(hWndParent, hDc)
 				Exit Sub
 			End If
-			ReleaseDC(m_hWnd, hDc)
+			ReleaseDC(hWndParent, hDc)
 		Catch ex As Exception
 			ExMsg(ex, "CFlatControl.DrawEdit", False)
 		End Try
@@ -425,7 +425,7 @@ Friend Class CFlatControl
 	Public Sub Refresh()
 		On Error Resume Next
 		' Focus counts when either the combo or its child edit has it.
-		OnPaint(m_hWnd = GetFocus Or m_hWndEdit = GetFocus, False)
+		OnPaint(m_hWnd = GetFocus Or (m_hWndEdit <> 0 And m_hWndEdit = GetFocus), False)
 	End Sub
 	
 	Private Sub pRelease()
@@ -449,7 +449,7 @@ Friend Class CFlatControl
                     bDdl = DroppedDown
                     ' VB compares before it applies Or, so this is true if either window has
                     ' focus.
-                    bFocus = (m_hWnd = GetFocus Or m_hWndEdit = GetFocus)
+                    bFocus = (m_hWnd = GetFocus Or (m_hWndEdit <> 0 And m_hWndEdit = GetFocus))
                     ' An open list is drawn as focused even without focus, so its frame is
                     ' highlighted and the style is pressed.
                     OnPaint(bFocus Or bDdl, bDdl)
@@ -491,7 +491,7 @@ Friend Class CFlatControl
 						If (m.WParam.ToInt32 \ 65536) = CBN_CLOSEUP Then
 							' After the list closes, the pressed look is replaced by the
 							' focus-based look.
-							OnPaint(m_hWnd = GetFocus Or m_hWndEdit = GetFocus, False)
+							OnPaint(m_hWnd = GetFocus Or (m_hWndEdit <> 0 And m_hWndEdit = GetFocus), False)
 						End If
 					End If
 			End Select
