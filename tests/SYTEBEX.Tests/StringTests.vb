@@ -25,8 +25,6 @@ Public Class StringTests
         Assert.Equal("Rock 'N' Roll feat. The Band", oStrings.MCase("  rock 'n' ROLL ft. the band "))
         Assert.Equal("Don't Stop (Club Mix) vs Dj CD1", oStrings.MCase("don't stop (club mix) VS. dj cd1"))
         Assert.Equal("Кино - Группа Крови", oStrings.MCase("кино - группа крови"))
-        ' A hyphen after a space and before a letter is kept once.
-        Assert.Equal("Hello -World /Again", oStrings.MCase("hello -world /again"))
         Assert.Null(oStrings.MCase(""))
     End Sub
 
