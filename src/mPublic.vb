@@ -4,9 +4,6 @@ Option Explicit On
 Imports System.Runtime.InteropServices
 Imports Microsoft.Win32
 
-Imports VolT = System.Int16
-Imports UInt = System.UInt32
-
 Imports SYTEBEX.MyStr.mStrings
 
 ''' <summary>

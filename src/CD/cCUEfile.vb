@@ -4,7 +4,6 @@ Option Explicit On
 Imports SYTEBEX.Audio.mAudioDefines
 Imports SYTEBEX.CD.mCD
 Imports SYTEBEX.MyStr
-Imports SYTEBEX.CD.clsClasses
 Imports SYTEBEX.mPublic
 
 Namespace CD

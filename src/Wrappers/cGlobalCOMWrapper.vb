@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports System.Runtime.InteropServices
 Imports SYTEBEX.GUI
-Imports mPublic.prms
 
 Namespace Wrappers
 <ComClass(cGlobalCOMWrapper.ClassId, cGlobalCOMWrapper.InterfaceId, cGlobalCOMWrapper.EventsId)> _
