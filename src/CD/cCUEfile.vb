@@ -11,12 +11,12 @@ Namespace CD
 ''' Reads and writes cue sheets for the collection tool. Files and tracks are 1-based, and a sheet
 ''' can be written only after a successful ReadCUE.
 ''' </summary>
-<Microsoft.VisualBasic.ComClass("6e1c825a-8fc7-4222-92bb-e02a9a51003a", "e98ab739-3c20-4e4c-be97-93b290fd215e", "2457c80f-73e2-400a-8a5a-9db96b2ede6a")> _
+<ComClass(CCUEfile.ClassId, CCUEfile.InterfaceId, CCUEfile.EventsId)> _
 Public Class CCUEfile
 
 	''' <summary>
-	''' These IDs must match the ComClass attribute above. Registered COM clients depend on them, so
-	''' they must never change.
+	''' The ComClass attribute above takes these IDs. Registered COM clients depend on them, so they
+	''' must never change.
 	''' </summary>
 	Public Const ClassId As String = "6e1c825a-8fc7-4222-92bb-e02a9a51003a"
 	Public Const InterfaceId As String = "e98ab739-3c20-4e4c-be97-93b290fd215e"
