@@ -74,10 +74,10 @@ Friend Structure cSettings
             My.Computer.FileSystem.CreateDirectory(AppTempPath)
         Me.AppRegistryPath = AppRegPath
         ' For a path "Software\App", this gives "Software\App\Settings".
-        Me.AppRegSettings = AppRegPath & "\Settings"
-        Me.AppRegWindows = AppRegPath & "\Windows"
-        Me.AppRegHistory = AppRegPath & "\History"
-        Me.AppRegTheme = AppRegPath & "\Theme"
+        Me.AppRegSettings = AppRegPath & RS_SETTINGS
+        Me.AppRegWindows = AppRegPath & RS_WINDOWS
+        Me.AppRegHistory = AppRegPath & RS_HISTORY
+        Me.AppRegTheme = AppRegPath & RS_THEME
 
         Dim ACT1 As String = "XXX"
         Dim ACT2 As String = "XXX"
@@ -114,7 +114,7 @@ Friend Structure cSettings
             If My.Computer.FileSystem.FileExists(LngFile) Then GUI.mGUI.LoadLngFile(LngFile)
         End If
         AlphaEnabled = GetRegBool(RegistrySections.REG_SETTINGS, RK_ALPHA_ENABLED, False)
-        AlphaLevel = GetRegInt(RegistrySections.REG_SETTINGS, RK_ALPHA_LEVEL, 240)
+        AlphaLevel = GetRegInt(RegistrySections.REG_SETTINGS, RK_ALPHA_LEVEL, GUI.mGUI.ALPHA_LEVEL_DEFAULT)
         ' Caps the level at 255, the top of the byte range.
         If AlphaLevel > 255 Then
             AlphaLevel = 255

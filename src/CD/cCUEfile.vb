@@ -430,7 +430,7 @@ Public Class CCUEfile
 
 		' The sheet is written to a temporary file first. The original is only replaced once
 		' writing has finished.
-		sDestFilePath = CUEFilePath + ".tmp"
+		sDestFilePath = CUEFilePath + TMP_DOT_FILE
 
 		Try
 			oStream = New System.IO.FileStream(sDestFilePath, System.IO.FileMode.Create, System.IO.FileAccess.Write, System.IO.FileShare.None)

@@ -780,7 +780,7 @@ Friend Class frmCUEEditor
                     Case ListColumns.COL_PAUSE, ListColumns.COL_PREGAP, ListColumns.COL_POSTGAP
                         ' Timing cells are reset to "00:00:00" rather than emptied, so they still
                         ' match the ##:##:## rule. START, number and file cells ignore Delete.
-                        rcList.FocusedRow.Record.Item(rcList.FocusedColumn.Index).Value = "00:00:00"
+                        rcList.FocusedRow.Record.Item(rcList.FocusedColumn.Index).Value = CUETime.ZeroCUETime
                         rcList.Populate()
                         If rcList.FocusedRow.Index < rcList.Rows.Count Then VB6.Support.SendKeys("{Down}", False)
                 End Select
