@@ -372,10 +372,9 @@ Friend Module mPublic
             ' Redirecting standard output requires UseShellExecute False, so File must be an
             ' executable path, not a document.
             myProcessStartInfo.UseShellExecute = False
-            Dim myProcess As New Process
-            ' Process.Start replaces the instance created above; only its output stream is handed
-            ' back. The process object is released then, and the stream stays open.
-            myProcess = Process.Start(myProcessStartInfo)
+            ' Only the output stream is handed back. The process object is released then, and the
+            ' stream stays open.
+            Dim myProcess As Process = Process.Start(myProcessStartInfo)
             Using myProcess
                 Return myProcess.StandardOutput
             End Using

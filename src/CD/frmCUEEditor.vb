@@ -129,11 +129,11 @@ Friend Class frmCUEEditor
             ToolTip1.SetToolTip(btnSwapArtistAndTitle, mGUI.LS(40033, Nothing, Nothing, Nothing, Nothing, Nothing))
 
             ' Only the "any word" option is stored; the other radio button is always its opposite.
-            optAllFirstLettersCaps.Checked = CBool(GetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_FirstCaps, True))
+            optAllFirstLettersCaps.Checked = GetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_FirstCaps, True)
             optFirstLetterCaps.Checked = Not optAllFirstLettersCaps.Checked
 
             ' Изменять все столбцы или только выделенный
-            If CBool(GetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_AllColumns, True)) Then
+            If GetRegBool(RegistrySections.REG_SETTINGS, RK_TAGS_AllColumns, True) Then
                 chkUpdateAllColumns.CheckState = CheckState.Checked
             Else
                 chkUpdateAllColumns.CheckState = CheckState.Unchecked

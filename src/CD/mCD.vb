@@ -166,7 +166,7 @@ Module mCD
 			For ix=1 To num_of_tracks
 				'Here we calculate the track length based on the difference in the track start time
 				'We calculate the length in seconds instead of frames so the MM Tagger will set the track length correctly
-				buf1=buf1 & CInt((CInt(aryIDStr(ix)) - CInt(aryIDStr(ix - 1))) \ 75) & " "
+				buf1=buf1 & (CInt(aryIDStr(ix)) - CInt(aryIDStr(ix - 1))) \ 75 & " "
 			Next ix
 
 			GetCDTrackLength=buf1.Trim

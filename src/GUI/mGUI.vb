@@ -504,7 +504,7 @@ Namespace GUI
 		''' Scales a pixel size by the DPI factor, so a factor of 1.25 turns 16 into 20.
 		''' </summary>
 		Friend Function DPICorrected(ByVal Size As Integer) As Integer
-			DPICorrected = CInt(CSng(Size * prms.DPIFactor))
+			DPICorrected = CInt(Size * prms.DPIFactor)
 		End Function
 
 		Friend Function LoadInterfaceTheme() As Boolean
