@@ -127,7 +127,7 @@ Friend Structure cSettings
         If Len(ProxyServer) = 0 Or ProxyPort = 0 Then UseProxy = False
     End Sub
 
-    Friend Sub SaveSetings()
+    Friend Sub SaveSettings()
 
     End Sub
 

@@ -47,7 +47,7 @@ Friend Class frmAlbumArt
     Dim m_Year As String
 
     Dim m_CurrentFolder As String
-    Dim m_EmbededImage As Boolean
+    Dim m_EmbeddedImage As Boolean
     ''' <summary>
     ''' Holds a bare file name, not a path. For embedded art it is the temp file under
     ''' prms.AppTempPathSL. Empty means no cover was found, and the search code relies on that.
@@ -78,10 +78,10 @@ Friend Class frmAlbumArt
         RaiseEvent OnHide()
     End Sub
 
-    Private Sub SaveToFileToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmSaveToFile.Click
+    Private Sub tsmSaveToFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmSaveToFile.Click
         Try
             ' Saving is offered only for embedded art, and its temp file must still exist.
-            If Not m_EmbededImage Then Exit Sub
+            If Not m_EmbeddedImage Then Exit Sub
             If Not Len(m_ExternalImageFile) > 0 Then Exit Sub
             If Not My.Computer.FileSystem.FileExists(prms.AppTempPathSL & m_ExternalImageFile) Then Exit Sub
 
@@ -232,7 +232,7 @@ Friend Class frmAlbumArt
         End If
     End Sub
 
-    Private Sub tmrShowEmbededArt_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrShowEmbeddedArt.Tick
+    Private Sub tmrShowEmbeddedArt_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrShowEmbeddedArt.Tick
         On Error Resume Next
 
         tmrShowEmbeddedArt.Enabled = False
@@ -335,7 +335,7 @@ Friend Class frmAlbumArt
             If Not My.Computer.FileSystem.FileExists(sFile) Then ClearArt() : Return False
 
             m_CurrentFolder = Path.GetFileName(sFile)
-            m_EmbededImage = False
+            m_EmbeddedImage = False
             tsSaveSeparator.Visible = False
             tsmSaveToFile.Visible = False
 
@@ -404,7 +404,7 @@ Friend Class frmAlbumArt
             If Not My.Computer.FileSystem.FileExists(sFile) Then _
             My.Computer.FileSystem.WriteAllBytes(sFile, System.Text.Encoding.Default.GetBytes(sBuffer), False)
 
-            m_EmbededImage = True
+            m_EmbeddedImage = True
             tsSaveSeparator.Visible = True
             tsmSaveToFile.Visible = True
 
@@ -434,7 +434,7 @@ Friend Class frmAlbumArt
         End If
     End Sub
 
-    Friend Sub ShowEmbededAlbumArt(ByVal iMimeID As Integer, _
+    Friend Sub ShowEmbeddedAlbumArt(ByVal iMimeID As Integer, _
                                    ByRef sBuffer As String, _
                                    ByRef sCurrentFolder As String)
         On Error Resume Next
@@ -477,7 +477,7 @@ Friend Class frmAlbumArt
         ' Does nothing while hidden, so the previous state stays until the window is shown.
         If Not Me.Visible Then Exit Sub
 
-        m_EmbededImage = False
+        m_EmbeddedImage = False
         tsSaveSeparator.Visible = False
         tsmSaveToFile.Visible = False
 

@@ -668,7 +668,7 @@ Friend Class frmCUEEditor
         End Try
     End Sub
     '
-    Private Sub btnExchangeArtistAndAlbum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSwapArtistAndTitle.Click
+    Private Sub btnSwapArtistAndTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSwapArtistAndTitle.Click
         Dim eRow As XtremeReportControl.ReportRow
         Dim sTemp As String
 

@@ -175,7 +175,7 @@ Module mCD
 		End Try
 	End Function
 
-	Friend Function GetCDDBServerList(ByRef m_CDDBServer As String) As String()
+	Friend Function GetCDDBServerList(ByRef sCDDBServer As String) As String()
 		Dim arySites(), sResU(), sIn, sd, sRes As String
 		Dim ix, pos1, pos2 As Integer
 
@@ -186,12 +186,12 @@ Module mCD
 
 			' A server name containing "cddb" makes the request identify itself as
 			' "WinampCDPlugin" instead of the application name.
-			If m_CDDBServer.ToLower Like "*cddb*" Then
+			If sCDDBServer.ToLower Like "*cddb*" Then
 				sd="WinampCDPlugin"
 			End If
 
 			sIn=prms.AppVersion.Replace(" "c, "_"c)
-			sd="http://" & m_CDDBServer & "/~cddb/cddb.cgi/?cmd=sites+&hello=sytebex_user+musicapp.example+" & sd & "+" & sIn & "&proto=5"
+			sd="http://" & sCDDBServer & "/~cddb/cddb.cgi/?cmd=sites+&hello=sytebex_user+musicapp.example+" & sd & "+" & sIn & "&proto=5"
 
 			sRes=WEB.OpenURL(sd, False)
 			If Len(sRes) > 0 Then
@@ -317,23 +317,23 @@ Module mCD
 						Case 210, 211	'found inexact matches chained in list (format like in exact match)
 							GetCDInfoByToc.MatchCode = CCDDBAlbumInfo.CDDB_MATCH_CODE.MATCH_MULTIPLE
 
-							Dim sMatchNumber As Integer
+							Dim iMatchNumber As Integer
 							Dim sMatch As String
 
 							'if more than 1 fit and we are not picking the first one,
 							'go through list and make a choice via a popup dialog
-							sMatchNumber=0
+							iMatchNumber=0
 
 							If bUseFirstMatch Then
-								sMatchNumber=1
+								iMatchNumber=1
 								' -1 takes the first match from the UTF-8 answer.
-								If bReQueryInUtf8 Then sMatchNumber=-1
+								If bReQueryInUtf8 Then iMatchNumber=-1
 							Else
-								sMatchNumber=GetUserSelection(sQueryResp1, sQueryResp2, hWnd)
+								iMatchNumber=GetUserSelection(sQueryResp1, sQueryResp2, hWnd)
 								'NOTE positive numbers indicate that the matchcode was determined on the ANSI answer
 								'negative numbers indicate that the matchcode was determined on the UTF8 answer,
 								' so therefore subsequent queries must be using protocol 6 (UTF8)
-								If sMatchNumber=0 Then
+								If iMatchNumber=0 Then
 									GetCDInfoByToc.MatchCode = CCDDBAlbumInfo.CDDB_MATCH_CODE.MATCH_NONE
 								End If
 							End If
@@ -348,16 +348,16 @@ Module mCD
 								aryQueryAnsi=Split(sQueryResp1, vbCrLf)
 								aryQueryUtf8=Split(sQueryResp2, vbCrLf)
 
-								' The sign of sMatchNumber picks the list and the protocol. Index
+								' The sign of iMatchNumber picks the list and the protocol. Index
 								' 0 of either list is the status line, so matches start at 1.
-								If sMatchNumber < 0 Then
+								If iMatchNumber < 0 Then
 									'meaning a utf8 query must be done
-									sMatch=aryQueryUtf8(Math.Abs(sMatchNumber))
+									sMatch=aryQueryUtf8(Math.Abs(iMatchNumber))
 									'now all subsequent commands must use utf8
 									bReQueryInUtf8=True
 								Else
 									'meaning an ANSI query is at issue here
-									sMatch=aryQueryAnsi(sMatchNumber)
+									sMatch=aryQueryAnsi(iMatchNumber)
 									bReQueryInUtf8=False
 								End If
 

@@ -146,8 +146,8 @@ Friend Module mFiles
         Try
             If bSaveAs Then
                 ' Сохранение файла
-                Dim dlgOpenFile As New SaveFileDialog
-                With dlgOpenFile
+                Dim dlgSaveFile As New SaveFileDialog
+                With dlgSaveFile
                     .Title = sTitle
                     .Filter = sFilter
                     .FilterIndex = iFilterIndex
@@ -163,12 +163,12 @@ Friend Module mFiles
                 End With
                 ' hWnd is an Int32 widened through IntPtr, so only handles that fit in 32 bits can
                 ' be passed.
-                If dlgOpenFile.ShowDialog(New Wrappers.CWindowWrapper(CType(hWnd, IntPtr))) = DialogResult.OK Then
-                    BrowseForFileHWnd = dlgOpenFile.FileName
+                If dlgSaveFile.ShowDialog(New Wrappers.CWindowWrapper(CType(hWnd, IntPtr))) = DialogResult.OK Then
+                    BrowseForFileHWnd = dlgSaveFile.FileName
                 Else ' Cancel
                     BrowseForFileHWnd = Nothing
                 End If
-                dlgOpenFile.Dispose()
+                dlgSaveFile.Dispose()
             Else
                 ' Открытие файла
                 Dim dlgOpenFile As New OpenFileDialog

@@ -40,7 +40,7 @@ Public Class cAudioSubsCOMWrapper
     End Sub
 
     Public Sub ShowEmbeddedAlbumArt(ByVal MimeID As Integer, ByRef Buffer As String, ByRef CurrentFolder As String)
-        m_AlbumArt.ShowEmbededAlbumArt(MimeID, Buffer, CurrentFolder)
+        m_AlbumArt.ShowEmbeddedAlbumArt(MimeID, Buffer, CurrentFolder)
     End Sub
 
     Public Sub ShowExternalAlbumArt(ByRef File As String, ByRef Artist As String, ByRef Album As String, ByRef Year As String)
