@@ -98,7 +98,7 @@ Public Class cGlobalCOMWrapper
     End Sub
 
     ''' <summary>
-    ''' InitApp never calls LoadInterfaceTheme, so a client only gets it by calling ReloadTheme.
+    ''' InitApp loads the theme already, through LoadSettings; this reloads the theme alone.
     ''' </summary>
     Public Sub ReloadTheme()
         mGUI.LoadInterfaceTheme()
