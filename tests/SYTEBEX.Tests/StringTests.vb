@@ -1,4 +1,4 @@
-''' <summary>The string jobs of Strings, as the host calls them.</summary>
+''' <summary>The string functions of Strings, as the host calls them.</summary>
 Public Class StringTests
 
     <Fact>
