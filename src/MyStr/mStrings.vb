@@ -132,7 +132,7 @@ Module mStrings
         On Error Resume Next
         Dim rslash As Integer
         rslash = InStrRev(strPath, "\")
-        If InStrRev(strPath, "\") > 1 Then
+        If rslash > 1 Then
             GetPathFromPath = Left(strPath, rslash - 1)
         Else
             GetPathFromPath = Nothing
